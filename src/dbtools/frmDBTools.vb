@@ -11,7 +11,7 @@ Public Class frmDBTools
         Dim timeStamp As String = dt.ToString("yyyy_MM_dd_HH_mm_ss")
 
         ' Folder of the chosen file; sqlite3.exe must sit in this same folder.
-        dir = System.IO.Path.GetDirectoryName(openfileDlg.FileName)
+        dir = System.IO.Path.GetDirectoryName(txtFile.Text)
         dir = dir + "\"
         Dim connStr As String = "Data Source=" + dir + "welsalix_offline_" & timeStamp & ".s3db;Pooling=true;Password=DB_PASSWORD_PLACEHOLDER;"
         Dim conn As New SQLiteConnection(connStr)
@@ -37,6 +37,7 @@ Public Class frmDBTools
         ' already exists, it does not start empty.
         Shell("cmd.exe /s /c """"" & dir & "sqlite3.exe"" -init """ & dir & timeStamp & ".sql"" """ & dir & "welsalix_offline.s3db""""", 1, 1)
 
+        conn.ConnectionString = "Data Source=" + dir + "welsalix_offline_" & timeStamp & ".s3db;Pooling=true;"
         conn.Open()
         conn.ChangePassword("DB_PASSWORD_PLACEHOLDER")
         conn.Close()
