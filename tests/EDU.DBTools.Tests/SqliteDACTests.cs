@@ -1,0 +1,58 @@
+using System;
+using System.Data.SQLite;
+using System.IO;
+using EDU.DBTools;
+using Xunit;
+
+public class SqliteDACTests : IDisposable
+{
+    private readonly string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".s3db");
+
+    public void Dispose()
+    {
+        SQLiteConnection.ClearAllPools();
+        File.Delete(file);
+    }
+
+    private long Count()
+    {
+        using (var conn = new SQLiteConnection("Data Source=" + file))
+        {
+            conn.Open();
+            return (long)new SQLiteCommand("SELECT count(*) FROM t", conn).ExecuteScalar();
+        }
+    }
+
+    [Fact]
+    public void PlainStatementsReturnRowsAffectedAndStay()
+    {
+        var dac = new SqliteDAC(file);
+        dac.ExecuteNoQuery("CREATE TABLE t (v INTEGER)");
+        Assert.Equal(2, dac.ExecuteNoQuery("INSERT INTO t VALUES (1), (2)"));
+        Assert.Equal(2, Count());
+    }
+
+    [Fact]
+    public void CommittedTransactionKeepsItsStatements()
+    {
+        var dac = new SqliteDAC(file);
+        dac.ExecuteNoQuery("CREATE TABLE t (v INTEGER)");
+        dac.BeginTransaction();
+        Assert.Equal(1, dac.ExecuteNoQuery("INSERT INTO t VALUES (1)", dac.Transaction));
+        Assert.Equal(1, dac.ExecuteNoQuery("INSERT INTO t VALUES (2)", dac.Transaction));
+        dac.Commit();
+        Assert.Equal(2, Count());
+    }
+
+    [Fact]
+    public void FailingStatementRollsBackWholeTransaction()
+    {
+        var dac = new SqliteDAC(file);
+        dac.ExecuteNoQuery("CREATE TABLE t (v INTEGER)");
+        dac.BeginTransaction();
+        dac.ExecuteNoQuery("INSERT INTO t VALUES (1)", dac.Transaction);
+        Assert.Throws<SQLiteException>(() => dac.ExecuteNoQuery("INSERT INTO missing VALUES (2)", dac.Transaction));
+        dac.Commit();
+        Assert.Equal(0, Count());
+    }
+}
