@@ -28,8 +28,10 @@ public class SqliteDACTests : IDisposable
     {
         var dac = new SqliteDAC(file);
         dac.ExecuteNoQuery("CREATE TABLE t (v INTEGER)");
-        Assert.Equal(2, dac.ExecuteNoQuery("INSERT INTO t VALUES (1), (2)"));
-        Assert.Equal(2, Count());
+        Assert.Equal(1, dac.ExecuteNoQuery("INSERT INTO t DEFAULT VALUES"));
+        Assert.Equal(1, dac.ExecuteNoQuery("INSERT INTO t DEFAULT VALUES"));
+        Assert.Equal(2, dac.ExecuteNoQuery("INSERT INTO t SELECT v FROM t"));
+        Assert.Equal(4, Count());
     }
 
     [Fact]
@@ -38,8 +40,8 @@ public class SqliteDACTests : IDisposable
         var dac = new SqliteDAC(file);
         dac.ExecuteNoQuery("CREATE TABLE t (v INTEGER)");
         dac.BeginTransaction();
-        Assert.Equal(1, dac.ExecuteNoQuery("INSERT INTO t VALUES (1)", dac.Transaction));
-        Assert.Equal(1, dac.ExecuteNoQuery("INSERT INTO t VALUES (2)", dac.Transaction));
+        Assert.Equal(1, dac.ExecuteNoQuery("INSERT INTO t DEFAULT VALUES", dac.Transaction));
+        Assert.Equal(1, dac.ExecuteNoQuery("INSERT INTO t DEFAULT VALUES", dac.Transaction));
         dac.Commit();
         Assert.Equal(2, Count());
     }
@@ -50,8 +52,8 @@ public class SqliteDACTests : IDisposable
         var dac = new SqliteDAC(file);
         dac.ExecuteNoQuery("CREATE TABLE t (v INTEGER)");
         dac.BeginTransaction();
-        dac.ExecuteNoQuery("INSERT INTO t VALUES (1)", dac.Transaction);
-        Assert.Throws<SQLiteException>(() => dac.ExecuteNoQuery("INSERT INTO missing VALUES (2)", dac.Transaction));
+        dac.ExecuteNoQuery("INSERT INTO t DEFAULT VALUES", dac.Transaction);
+        Assert.Throws<SQLiteException>(() => dac.ExecuteNoQuery("INSERT INTO missing DEFAULT VALUES", dac.Transaction));
         dac.Commit();
         Assert.Equal(0, Count());
     }
