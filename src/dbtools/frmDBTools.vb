@@ -4,7 +4,6 @@ Namespace dbtools
 Public Class frmDBTools
     Private Sub btnFixMalform_Click(sender As System.Object, e As System.EventArgs) Handles btnFixMalform.Click
         If (txtFile.Text = "") Then
-            Exit Sub
         End If
         Dim dir As String
         Dim dt As Date = Date.Now
@@ -29,13 +28,13 @@ Public Class frmDBTools
         conn.Close()
 
         'sqlite3.exe alldbdumpbatt.s3db .dump > dump.sql
-        'sqlite3.exe -init dump.sql newdb.s3db
+        'sqlite3.exe -init dump.sql newdb.s3db .quit
         procRun = """" & dir & "sqlite3.exe"" """ & dir & "welsalix_offline_" & timeStamp & ".s3db"" .dump > """ & dir & timeStamp & ".sql"""
         ' Wait is True, so the dump file is fully written before the next command reads it.
         Shell("cmd.exe /s /c """ & procRun & """", 1, 1)
         ' Replays the dump into welsalix_offline.s3db in the same folder; if a file with that name
         ' already exists, it does not start empty.
-        Shell("cmd.exe /s /c """"" & dir & "sqlite3.exe"" -init """ & dir & timeStamp & ".sql"" """ & dir & "welsalix_offline.s3db""""", 1, 1)
+        Shell("cmd.exe /s /c """"" & dir & "sqlite3.exe"" -init """ & dir & timeStamp & ".sql"" """ & dir & "welsalix_offline.s3db"" .quit""", 1, 1)
 
         conn.ConnectionString = "Data Source=" + dir + "welsalix_offline_" & timeStamp & ".s3db;Pooling=true;"
         conn.Open()

@@ -44,7 +44,10 @@ Public Class FixDatabaseTests
         SQLiteConnection.ClearAllPools()
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sqlite3.exe"), Path.Combine(folder, "sqlite3.exe"))
 
-        ClickFix(dbFile)
+        ' The replay's shell must end on its own: no one types into its console.
+        Dim fix As New Threading.Thread(Sub() ClickFix(dbFile)) With {.IsBackground = True}
+        fix.Start()
+        Assert.True(fix.Join(TimeSpan.FromSeconds(30)), "Fix Database Corrupt is still waiting")
         SQLiteConnection.ClearAllPools()
 
         Assert.Equal(2, Rows(dbFile, Password))
