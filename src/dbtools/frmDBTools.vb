@@ -4,6 +4,7 @@ Namespace dbtools
 Public Class frmDBTools
     Private Sub btnFixMalform_Click(sender As System.Object, e As System.EventArgs) Handles btnFixMalform.Click
         If (txtFile.Text = "") Then
+            Exit Sub
         End If
         Dim dir As String
         Dim dt As Date = Date.Now
@@ -21,6 +22,7 @@ Public Class frmDBTools
             System.IO.File.Delete(txtFile.Text)
         Catch ex As Exception
             MsgBox(ex.Message())
+            Exit Sub
         End Try
         conn.Open()
         ' Removes encryption from the timestamped copy so sqlite3.exe can read it for the dump.
