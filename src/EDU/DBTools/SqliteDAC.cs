@@ -43,10 +43,12 @@ namespace EDU.DBTools
                 if (this.m_SqliteConnection.State != System.Data.ConnectionState.Open)
                     this.m_SqliteConnection.Open();
 
-                SQLiteCommand cNoQuery = this.m_SqliteConnection.CreateCommand();
-                cNoQuery.CommandType = CommandType.Text;
-                cNoQuery.CommandText = sql;
-                rowNum = cNoQuery.ExecuteNonQuery();
+                using (SQLiteCommand cNoQuery = this.m_SqliteConnection.CreateCommand())
+                {
+                    cNoQuery.CommandType = CommandType.Text;
+                    cNoQuery.CommandText = sql;
+                    rowNum = cNoQuery.ExecuteNonQuery();
+                }
 			}
 			catch(Exception ex)
 			{
@@ -70,11 +72,13 @@ namespace EDU.DBTools
                 if (this.m_SqliteConnection.State != System.Data.ConnectionState.Open)
                     this.m_SqliteConnection.Open();
 
-                SQLiteCommand cNoQuery = this.m_SqliteConnection.CreateCommand();
-                cNoQuery.CommandType = CommandType.Text;
-                cNoQuery.CommandText = sql;
-                cNoQuery.Transaction = trans;
-                rowNum = cNoQuery.ExecuteNonQuery();
+                using (SQLiteCommand cNoQuery = this.m_SqliteConnection.CreateCommand())
+                {
+                    cNoQuery.CommandType = CommandType.Text;
+                    cNoQuery.CommandText = sql;
+                    cNoQuery.Transaction = trans;
+                    rowNum = cNoQuery.ExecuteNonQuery();
+                }
             }
             catch (Exception ex)
             {
