@@ -33,10 +33,10 @@ Public Class frmDBTools
         'sqlite3.exe -init dump.sql newdb.s3db .quit
         procRun = """" & dir & "sqlite3.exe"" """ & dir & "welsalix_offline_" & timeStamp & ".s3db"" .dump > """ & dir & timeStamp & ".sql"""
         ' Wait is True, so the dump file is fully written before the next command reads it.
-        Shell("cmd.exe /s /c """ & procRun & """", 1, 1)
+        Shell("cmd.exe /s /c """ & procRun & """", AppWinStyle.NormalFocus, True)
         ' Replays the dump into welsalix_offline.s3db in the same folder; if a file with that name
         ' already exists, it does not start empty.
-        Shell("cmd.exe /s /c """"" & dir & "sqlite3.exe"" -init """ & dir & timeStamp & ".sql"" """ & dir & "welsalix_offline.s3db"" .quit""", 1, 1)
+        Shell("cmd.exe /s /c """"" & dir & "sqlite3.exe"" -init """ & dir & timeStamp & ".sql"" """ & dir & "welsalix_offline.s3db"" .quit""", AppWinStyle.NormalFocus, True)
 
         conn.ConnectionString = "Data Source=" + dir + "welsalix_offline_" & timeStamp & ".s3db;Pooling=true;"
         conn.Open()
