@@ -15,7 +15,6 @@ Public Class frmDBTools
         dir = dir + "\"
         Dim connStr As String = "Data Source=" + dir + "welsalix_offline_" & timeStamp & ".s3db;Pooling=true;Password=DB_PASSWORD_PLACEHOLDER;"
         Dim conn As New SQLiteConnection(connStr)
-        Dim comm As New SQLiteCommand("", conn)
         Dim procRun As String
         System.IO.File.Copy(txtFile.Text, dir & "welsalix_offline_" & timeStamp & ".s3db", True)
         Try
@@ -45,7 +44,6 @@ Public Class frmDBTools
         ' The rebuilt file is unencrypted, so it opens without a password until one is set below.
         Dim newConnStr As String = "Data Source=" + dir + "welsalix_offline.s3db;Pooling=true;"
         Dim newConn As New SQLiteConnection(newConnStr)
-        Dim newComm As New SQLiteCommand("", newConn)
 
         newConn.Open()
         newConn.ChangePassword("DB_PASSWORD_PLACEHOLDER")
