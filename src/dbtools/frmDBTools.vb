@@ -7,8 +7,7 @@ Public Class frmDBTools
             Exit Sub
         End If
         Dim dir As String
-        Dim dt As Date = Date.Now
-        Dim timeStamp As String = dt.ToString("yyyy_MM_dd_HH_mm_ss")
+        Dim timeStamp As String = Date.Now.ToString("yyyy_MM_dd_HH_mm_ss")
 
         ' Folder of the chosen file; sqlite3.exe must sit in this same folder.
         dir = System.IO.Path.GetDirectoryName(txtFile.Text)
